@@ -50,7 +50,7 @@ Partial Public Class LabResult_ResultTypeRH
                         If Not IsDBNull(dtLabInfo.Rows(0)("PatientName")) Then
                             strPatientName = dtLabInfo.Rows(0)("PatientName").ToString.Trim
                             DivPtype.InnerHtml = Nothing
-                            If Len(Request("ptType").Trim()) > 0 Then
+                            If Len(Request("ptType")) > 0 Then
                                 If Request("ptType").Trim.ToLower = "vip" Then
                                     DivPtype.Attributes.Add("class", "vipStyle Legend")
                                     DivPtype.InnerText = "VIP"
@@ -72,7 +72,7 @@ Partial Public Class LabResult_ResultTypeRH
                             hdnDoctorCode.Value = ""
                         End If
 
-                        If Not IsNothing(dtLabInfo.Rows(0)("BMC_IPOP")) Then
+                        If Not IsDBNull(dtLabInfo.Rows(0)("BMC_IPOP")) Then
                             If dtLabInfo.Rows(0)("BMC_IPOP").Trim().Length > 0 Then
                                 Dim strOPIP = dtLabInfo.Rows(0)("BMC_IPOP").Trim()
                                 Select Case strOPIP
@@ -212,20 +212,20 @@ Partial Public Class LabResult_ResultTypeRH
             If hdnRequiredAction.Value.Trim() = "U" Then
                 objDto.TRH_SerialNo = hdnExistingSerial.Value.Trim()
             Else
-                objDto.TRH_SerialNo = objBll.GetLastRHTypeResultSerial(hdnHospitalCode.Value.Trim(), Year(Now.Date).ToString)
+                objDto.TRH_SerialNo = objBll.GetLastRHTypeResultSerial(Session("HoCode"), Year(Now.Date).ToString)
             End If
             If Len(objDto.TRH_SerialNo) <= 0 Then
                 Throw New Exception("Invalid Serial No.")
             End If
 
-            objDto.TRH_MHCode = hdnHospitalCode.Value.Trim()
-            objDto.TRH_OutLet = hdnOutletCode.Value.Trim()
+            objDto.TRH_MHCode = Session("HoCode")
+            objDto.TRH_OutLet = Session("OutletCode")
             objDto.TRH_EntryDate = DateTime.Now
-            objDto.TRH_BillBookNo = hdnBillBookNo.Value.Trim()
-            objDto.TRH_User = hdnUserCode.Value.Trim()
-            objDto.TRH_GroupOfTest = hdnTestGroup.Value.Trim()
-            objDto.TRH_Test = hdnTestCode.Value.Trim()
-            objDto.TRH_BillNo = hdnBillNo.Value.Trim()
+            objDto.TRH_BillBookNo = Request("BmcSlno").Trim
+            objDto.TRH_User = Session("UserCode")
+            objDto.TRH_GroupOfTest = Request("Mainpro").Trim
+            objDto.TRH_Test = Request("Subpro").Trim
+            objDto.TRH_BillNo = Request("bmcCnt").Trim
             If chkProvisionalResult.Checked = True Then
                 objDto.TRH_ProvisionalResult = True
             Else
@@ -332,7 +332,7 @@ Partial Public Class LabResult_ResultTypeRH
     Public Sub LoadDataIfExists()
         Dim dt As New DataTable
         dt = New DataTable
-        dt = New LabResultBLL().GetExistingRHTypeResult(hdnBillBookNo.Value.Trim(), hdnBillNo.Value.Trim(), hdnTestCode.Value.Trim())
+        dt = New LabResultBLL().GetExistingRHTypeResult(Request("BmcSlno").Trim, Request("bmcCnt").Trim, Request("Subpro").Trim)
         If dt.Rows.Count > 0 Then
             RunScript("$('#btnPrint').removeAttr('disabled');", True)
             hdnRequiredAction.Value = "U"
@@ -371,7 +371,7 @@ Partial Public Class LabResult_ResultTypeRH
         End If
 
         dt = New DataTable
-        dt = New LabResultBLL().GetProvionalAndHideStatus(hdnBillBookNo.Value.Trim(), hdnBillNo.Value.Trim(), hdnTestCode.Value.Trim(), hdnTestGroup.Value.Trim())
+        dt = New LabResultBLL().GetProvionalAndHideStatus(Request("BmcSlno").Trim, Request("bmcCnt").Trim, Request("Subpro").Trim, Request("Mainpro").Trim)
         If dt.Rows.Count > 0 Then
             If dt.Rows(0)("ProvisionalResult") = "P" Then
                 chkProvisionalResult.Checked = True
@@ -382,7 +382,7 @@ Partial Public Class LabResult_ResultTypeRH
                 chkHideResult.Checked = True
             Else
                 chkHideResult.Checked = False
-                If Request("ptType").Trim.ToLower = "vip" Or Request("ptType").Trim.ToLower = "vvip" Then
+                If Trim(Request("ptType")).ToLower = "vip" Or Trim(Request("ptType")).ToLower = "vvip" Then
                     chkHideResult.Checked = True
                 End If
             End If

@@ -5,7 +5,7 @@ Imports Npgsql
 <TestFixture>
 Public Class ResultTypeRHTests
     Const Site As String = "http://127.0.0.1:8080/"
-    Const Screen As String = "/src/ResultTypeRH.aspx?BmcSlno=BB2026001&bmcCnt=1&Mainpro=BG&Subpro=RH&namemainproc=Blood%20Group&TestName=RH%20Type&ptType="
+    Const Screen As String = "/src/ResultTypeRH.aspx?BmcSlno=BB2026001&bmcCnt=1&Mainpro=BG&Subpro=RH&namemainproc=Blood%20Group&TestName=RH%20Type"
     Private ReadOnly root As String = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../"))
 
     Private Function Sql(query As String) As Object
@@ -22,10 +22,10 @@ Public Class ResultTypeRHTests
     End Sub
 
     ' Signs in through the stand-in and comes back to the screen: the client and the screen's html.
-    Private Function SignIn(userCode As String, Optional ptType As String = "") As Tuple(Of HttpClient, String)
+    Private Function SignIn(userCode As String, Optional query As String = "") As Tuple(Of HttpClient, String)
         Dim client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()}) With {.BaseAddress = New Uri(Site)}
         Dim html = client.GetStringAsync("stubs/Login.aspx?UserCode=" & userCode & "&UserName=Tester&HoCode=MH01&LbCode=LB01&OutletCode=OT01&ReturnUrl=" &
-            WebUtility.UrlEncode(Screen & ptType)).Result
+            WebUtility.UrlEncode(Screen & query)).Result
         Return Tuple.Create(client, html)
     End Function
 
@@ -71,7 +71,7 @@ Public Class ResultTypeRHTests
     <Test>
     Public Sub OpenScreen_VipWithoutRightsOrSections_MarksAndLocks()
         Sql("UPDATE labparameter SET worklist_required = 'N', sc_required = 'N'")
-        Dim html = SignIn("U02", "vip").Item2
+        Dim html = SignIn("U02", "&ptType=vip").Item2
         StringAssert.Contains("class=""vipStyle Legend"">VIP", html)
         StringAssert.IsMatch("id=""chkHideResult""[^>]*checked", html)
         StringAssert.IsMatch("id=""txtEnteredBy""[^>]*disabled", html)
@@ -91,7 +91,7 @@ Public Class ResultTypeRHTests
     <Test>
     Public Sub Save_FirstInsertsThenSecondUpdatesUnderSameSerial()
         Dim session = SignIn("U01")
-        Dim html = Save(session.Item1, session.Item2, "POS", "chkProvisionalResult", "on")
+        Dim html = Save(session.Item1, session.Item2, "POS", "chkProvisionalResult", "on", "hdnUserCode", "U02", "hdnOutletCode", "OT09", "hdnHospitalCode", "XX", "hdnBillNo", "2")
         Dim serial = "MH01/" & Now.Year & "/1"
         StringAssert.Contains("ShowSuccess();", html)
         Assert.AreEqual("U", Field(html, "hdnRequiredAction"))
@@ -99,13 +99,17 @@ Public Class ResultTypeRHTests
         Assert.AreEqual("POS", Field(html, "hdnRHCode"))
         Assert.AreEqual("checked POS", Field(html, "txtRemarks"))
         StringAssert.IsMatch("id=""chkProvisionalResult""[^>]*checked", html)
-        Assert.AreEqual(serial & " POS checked POS LT01 OT01 t f", Sql("SELECT concat_ws(' ', ptc_slno, bgc_rhtype, bgc_remarks_type, bgc_done, outlet_code, provisional, hide) FROM rhtyperesult"))
+        Assert.AreEqual(serial & " POS checked POS LT01 U01 OT01 1 t f", Sql("SELECT concat_ws(' ', ptc_slno, bgc_rhtype, bgc_remarks_type, bgc_done, user_code, outlet_code, bmc_cnt, provisional, hide) FROM rhtyperesult"))
         Assert.AreEqual("P N Y", Sql("SELECT concat_ws(' ', tsc_provisional, tsc_resulthide, tsc_entrystatus) FROM testresult"))
 
         html = Save(session.Item1, html, "NEG", "chkHideResult", "on")
         StringAssert.Contains("ShowSuccess();", html)
         Assert.AreEqual(serial & " NEG 1", Sql("SELECT concat_ws(' ', max(ptc_slno), max(bgc_rhtype), count(*)) FROM rhtyperesult"))
         Assert.AreEqual("N Y Y", Sql("SELECT concat_ws(' ', tsc_provisional, tsc_resulthide, tsc_entrystatus) FROM testresult"))
+
+        Sql("INSERT INTO rhtyperesult VALUES ('MH01/2025/9', 'POS', '', 'LT01', 'MH01', 'OT01', now(), 'BB2025009', '1', 'U01', 'BG', 'RH', false, false)")
+        StringAssert.Contains("unable to save result", Save(session.Item1, html, "NEG", "hdnExistingSerial", "MH01/2025/9"))
+        Assert.AreEqual("BB2025009 POS", Sql("SELECT concat_ws(' ', bmc_slno, bgc_rhtype) FROM rhtyperesult WHERE ptc_slno = 'MH01/2025/9'"))
     End Sub
 
     <Test>

@@ -46,14 +46,14 @@ Namespace Cylaza.Mediware.CAS.Core
             Return prefix & GetTable("SELECT COALESCE(MAX(substr(ptc_slno, length(@p0) + 1)::int), 0) + 1 FROM rhtyperesult WHERE left(ptc_slno, length(@p0)) = @p0", prefix).Rows(0)(0)
         End Function
 
-        ' action I inserts, U updates the result saved under TRH_SerialNo; ReturnStatus T saved, C the test is already verified, F nothing saved.
+        ' action I inserts, U updates the result saved under TRH_SerialNo for the same bill line; ReturnStatus T saved, C the test is already verified, F nothing saved.
         Public Function SaveRHTypeResult(ByVal objDto As TypeRHResultEntryDto, ByVal action As String) As TypeRHResultEntryDto
             Dim sql As String
             If action = "I" Then
                 sql = "INSERT INTO rhtyperesult VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13)"
             ElseIf action = "U" Then
                 sql = "UPDATE rhtyperesult SET bgc_rhtype = @p1, bgc_remarks_type = @p2, bgc_done = @p3, mh_code = @p4, outlet_code = @p5, entry_date = @p6, " &
-                    "bmc_slno = @p7, bmc_cnt = @p8, user_code = @p9, pd_code = @p10, tsc_pdcodesub = @p11, provisional = @p12, hide = @p13 WHERE ptc_slno = @p0"
+                    "bmc_slno = @p7, bmc_cnt = @p8, user_code = @p9, pd_code = @p10, tsc_pdcodesub = @p11, provisional = @p12, hide = @p13 WHERE ptc_slno = @p0 AND bmc_slno = @p7 AND bmc_cnt = @p8 AND tsc_pdcodesub = @p11"
             Else
                 objDto.ReturnStatus = "F"
                 Return objDto
