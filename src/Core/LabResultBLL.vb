@@ -53,7 +53,7 @@ Namespace Cylaza.Mediware.CAS.Core
                 sql = "INSERT INTO rhtyperesult VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13)"
             ElseIf action = "U" Then
                 sql = "UPDATE rhtyperesult SET bgc_rhtype = @p1, bgc_remarks_type = @p2, bgc_done = @p3, mh_code = @p4, outlet_code = @p5, entry_date = @p6, " &
-                    "bmc_slno = @p7, bmc_cnt = @p8, user_code = @p9, pd_code = @p10, tsc_pdcodesub = @p11, provisional = @p12, hide = @p13 WHERE ptc_slno = @p0 AND bmc_slno = @p7 AND bmc_cnt = @p8 AND tsc_pdcodesub = @p11"
+                    "user_code = @p9, pd_code = @p10, provisional = @p12, hide = @p13 WHERE ptc_slno = @p0 AND bmc_slno = @p7 AND bmc_cnt = @p8 AND tsc_pdcodesub = @p11"
             Else
                 objDto.ReturnStatus = "F"
                 Return objDto
