@@ -149,7 +149,6 @@ Partial Public Class LabResult_ResultTypeRH
                         txtEnteredBy.Disabled = True
                     End If
 
-                    validationRecord = 0
                     validationRecord = CType(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='PROVI_RESULTMARK_INENTRY'").Count
                     If validationRecord > 0 Then
                         chkProvisionalResult.Attributes.Remove("disabled")
@@ -331,7 +330,6 @@ Partial Public Class LabResult_ResultTypeRH
 
     Public Sub LoadDataIfExists()
         Dim dt As New DataTable
-        dt = New DataTable
         dt = New LabResultBLL().GetExistingRHTypeResult(Request("BmcSlno").Trim, Request("bmcCnt").Trim, Request("Subpro").Trim)
         If dt.Rows.Count > 0 Then
             RunScript("$('#btnPrint').removeAttr('disabled');", True)
@@ -370,7 +368,6 @@ Partial Public Class LabResult_ResultTypeRH
             End If
         End If
 
-        dt = New DataTable
         dt = New LabResultBLL().GetProvionalAndHideStatus(Request("BmcSlno").Trim, Request("bmcCnt").Trim, Request("Subpro").Trim, Request("Mainpro").Trim)
         If dt.Rows.Count > 0 Then
             If dt.Rows(0)("ProvisionalResult") = "P" Then
@@ -497,7 +494,6 @@ Partial Public Class LabResult_ResultTypeRH
         Try
             Dim strbmcslno As String
             strbmcslno = Request("BmcSlno")
-            Dim tbl As New Table
             Dim dtUser As DataTable
             Dim objBll As New MenuBLL
             Dim dtHiddenResultDataTable As DataTable
@@ -515,7 +511,6 @@ Partial Public Class LabResult_ResultTypeRH
             dtHiddenResultDataTable.Columns.Add("REPTYPE")
             dtHiddenResultDataTable.Columns.Add("PGCODE")
             dtHiddenResultDataTable.Columns.Add("SMC_SLNO")
-            dtResults = New DataTable
             dtResults = New LabResultBLL().GetSelectedResultForTempPrint(strbmcslno)
             Dim dr As DataRow
             For Each drResult In dtResults.Rows
@@ -549,7 +544,6 @@ Partial Public Class LabResult_ResultTypeRH
             Next
             If dtHiddenResultDataTable.Rows.Count > 0 Then
                 Dim strsrc As String = ""
-                printStatusString = ""
                 '' set print preview mode
                 printStatusString = "P"
                 strsrc = "ResultPrintPreview.aspx?Page=ResultPreview"
