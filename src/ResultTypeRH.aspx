@@ -22,7 +22,7 @@
     </script>
 </head>
 <body>
-    <form id="REurineMicroscopy" runat="server">
+    <form id="frmResultTypeRH" runat="server">
         <asp:ScriptManager ID="ScriptManager1" runat="server" />
         <asp:UpdateProgress ID="divLoadMessage" runat="server"><ProgressTemplate>Loading...</ProgressTemplate></asp:UpdateProgress>
         <asp:UpdatePanel ID="updMessage" runat="server"><ContentTemplate><div id="divMessage"></div></ContentTemplate></asp:UpdatePanel>

@@ -424,12 +424,12 @@ Partial Public Class LabResult_ResultTypeRH
     Protected WithEvents updMessage As Global.System.Web.UI.UpdatePanel
 
     '''<summary>
-    '''REurineMicroscopy control.
+    '''frmResultTypeRH control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents REurineMicroscopy As Global.System.Web.UI.HtmlControls.HtmlForm
+    Protected WithEvents frmResultTypeRH As Global.System.Web.UI.HtmlControls.HtmlForm
 
 End Class
